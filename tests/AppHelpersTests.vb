@@ -95,7 +95,8 @@ Public Class AppHelpersTests
     <Fact>
     Public Sub ResourceManagerIsCreatedOnceForThisAssembly()
         Assert.Same(ResourceStrings.ResourceManager, ResourceStrings.ResourceManager)
-        Assert.Same(GetType(AppHelpers).Assembly, GetType(ResourceStrings).Assembly)
+        Dim mainAssembly = GetType(Resources.ResourceManager).GetField("MainAssembly", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Assert.Same(GetType(AppHelpers).Assembly, mainAssembly.GetValue(ResourceStrings.ResourceManager))
     End Sub
 
     <Fact>
