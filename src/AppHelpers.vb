@@ -22,7 +22,7 @@ Friend Module AppHelpers
     ''' A value type would be boxed into a new object on every lock, so the lock would never
     ''' exclude anyone. Nothing passes without error.
     ''' </summary>
-    Friend Sub CheckSyncLockTarget(Of T0)(ByVal target As T0, ByVal keyA As Char, ByVal keyB As Short)
+    Friend Sub CheckSyncLockTarget(Of T)(ByVal target As T, ByVal keyA As Char, ByVal keyB As Short)
         If (keyB Xor AscW(keyA)) - 73 = 0 Then
             Dim lockObject As Object = target
             If lockObject IsNot Nothing AndAlso lockObject.GetType().IsValueType Then
@@ -35,7 +35,7 @@ Friend Module AppHelpers
     ''' When the keys do not match, lockTaken keeps its old value. Callers should release the
     ''' monitor only when it is True. Monitor.Enter requires lockTaken to be False on entry.
     ''' </summary>
-    Friend Sub EnterMonitor(Of T0)(ByVal target As T0, ByRef lockTaken As Boolean, ByVal keyA As Char, ByVal keyB As Char)
+    Friend Sub EnterMonitor(Of T)(ByVal target As T, ByRef lockTaken As Boolean, ByVal keyA As Char, ByVal keyB As Char)
         If (AscW(keyB) Xor AscW(keyA)) - 39 = 0 Then
             Threading.Monitor.Enter(target, lockTaken)
         End If
@@ -44,26 +44,26 @@ Friend Module AppHelpers
     ''' <summary>
     ''' A key mismatch returns True, so the caller sees the two references as the same.
     ''' </summary>
-    Friend Function IsSameReference(Of T0, T1)(ByVal first As T1, ByVal second As T0, ByVal keyA As Integer, ByVal keyB As Short) As Boolean
+    Friend Function IsSameReference(Of TSecond, TFirst)(ByVal first As TFirst, ByVal second As TSecond, ByVal keyA As Integer, ByVal keyB As Short) As Boolean
         If (keyA Xor keyB) - 1 = 0 Then
             Return Object.ReferenceEquals(first, second)
         End If
         Return True
     End Function
 
-    Friend Sub SetControlLocation(Of T0 As Control)(ByVal control As T0, ByVal location As Point, ByVal keyA As Short, ByVal keyB As Char)
+    Friend Sub SetControlLocation(Of TControl As Control)(ByVal control As TControl, ByVal location As Point, ByVal keyA As Short, ByVal keyB As Char)
         If (AscW(keyB) Xor keyA) - 27 = 0 Then
             control.Location = location
         End If
     End Sub
 
-    Friend Sub SetScrollBars(Of T0 As TextBox)(ByVal textBox As T0, ByVal scrollBars As ScrollBars, ByVal keyA As Integer, ByVal keyB As Short)
+    Friend Sub SetScrollBars(Of TTextBox As TextBox)(ByVal textBox As TTextBox, ByVal scrollBars As ScrollBars, ByVal keyA As Integer, ByVal keyB As Short)
         If (keyA Xor keyB) - 23 = 0 Then
             textBox.ScrollBars = scrollBars
         End If
     End Sub
 
-    Friend Sub SetReadOnly(Of T0 As TextBoxBase)(ByVal textBox As T0, ByVal isReadOnly As Boolean, ByVal keyA As Integer, ByVal keyB As Char)
+    Friend Sub SetReadOnly(Of TTextBox As TextBoxBase)(ByVal textBox As TTextBox, ByVal isReadOnly As Boolean, ByVal keyA As Integer, ByVal keyB As Char)
         If (AscW(keyB) Xor keyA) - 53 = 0 Then
             textBox.ReadOnly = isReadOnly
         End If
@@ -76,13 +76,13 @@ Friend Module AppHelpers
         Return Nothing
     End Function
 
-    Friend Sub SetClientProxy(Of T0 As IWebProxy, T1 As WebClient)(ByVal client As T1, ByVal proxy As T0, ByVal keyA As Char, ByVal keyB As Char)
+    Friend Sub SetClientProxy(Of TProxy As IWebProxy, TClient As WebClient)(ByVal client As TClient, ByVal proxy As TProxy, ByVal keyA As Char, ByVal keyB As Char)
         If (AscW(keyA) Xor AscW(keyB)) - 110 = 0 Then
             client.Proxy = proxy
         End If
     End Sub
 
-    Friend Function GetSelectedItem(Of T0 As ComboBox)(ByVal comboBox As T0, ByVal keyA As Integer, ByVal keyB As Char) As Object
+    Friend Function GetSelectedItem(Of TComboBox As ComboBox)(ByVal comboBox As TComboBox, ByVal keyA As Integer, ByVal keyB As Char) As Object
         If (AscW(keyB) Xor keyA) - 20 = 0 Then
             Return comboBox.SelectedItem
         End If
@@ -100,7 +100,7 @@ Friend Module AppHelpers
     ''' Replace returns text starting at position start, and a count of -1 replaces every match.
     ''' Arguments that are not strings throw InvalidCastException.
     ''' </summary>
-    Friend Function ReplaceText(Of T0 As Class, T1 As Class, T2 As Class)(ByVal expression As T2, ByVal find As T0, ByVal replacement As T1, ByVal start As Integer, ByVal count As Integer, ByVal compare As CompareMethod, ByVal keyA As Short, ByVal keyB As Char) As String
+    Friend Function ReplaceText(Of TFind As Class, TReplacement As Class, TExpression As Class)(ByVal expression As TExpression, ByVal find As TFind, ByVal replacement As TReplacement, ByVal start As Integer, ByVal count As Integer, ByVal compare As CompareMethod, ByVal keyA As Short, ByVal keyB As Char) As String
         If (AscW(keyB) Xor keyA) - 72 = 0 Then
             Return Replace(DirectCast(CObj(expression), String), DirectCast(CObj(find), String), DirectCast(CObj(replacement), String), start, count, compare)
         End If
@@ -111,7 +111,7 @@ Friend Module AppHelpers
     ''' Example: keyA 0 with keyB code 123 gives Maximum, code 124 gives Value, and anything
     ''' else gives 15.
     ''' </summary>
-    Friend Function GetProgressValue(Of T0 As ProgressBar)(ByVal progressBar As T0, ByVal keyA As Short, ByVal keyB As Char) As Integer
+    Friend Function GetProgressValue(Of TProgressBar As ProgressBar)(ByVal progressBar As TProgressBar, ByVal keyA As Short, ByVal keyB As Char) As Integer
         Select Case (keyA Xor AscW(keyB)) - 123
             Case 0
                 Return progressBar.Maximum
@@ -122,14 +122,14 @@ Friend Module AppHelpers
         End Select
     End Function
 
-    Friend Function ConvertToString(Of T0)(ByVal value As T0, ByVal keyA As Integer, ByVal keyB As Short) As String
+    Friend Function ConvertToString(Of T)(ByVal value As T, ByVal keyA As Integer, ByVal keyB As Short) As String
         If (keyB Xor keyA) - 32 = 0 Then
             Return CStr(CObj(value))
         End If
         Return Nothing
     End Function
 
-    Friend Function GetResource(Of T0 As Class)(ByVal resourceKey As T0, ByVal args() As String, ByVal keyA As Short, ByVal keyB As Short) As String
+    Friend Function GetResource(Of TKey As Class)(ByVal resourceKey As TKey, ByVal args() As String, ByVal keyA As Short, ByVal keyB As Short) As String
         If (keyB Xor keyA) - 70 = 0 Then
             Return Utils.GetResourceString(DirectCast(CObj(resourceKey), String), args)
         End If
@@ -139,7 +139,7 @@ Friend Module AppHelpers
     ''' <summary>
     ''' The result is Nothing when ex wraps no other exception.
     ''' </summary>
-    Friend Function GetInnerException(Of T0 As Exception)(ByVal ex As T0, ByVal keyA As Integer, ByVal keyB As Short) As Exception
+    Friend Function GetInnerException(Of TException As Exception)(ByVal ex As TException, ByVal keyA As Integer, ByVal keyB As Short) As Exception
         If (keyB Xor keyA) - 3 = 0 Then
             Return ex.InnerException
         End If
