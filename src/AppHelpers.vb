@@ -24,8 +24,7 @@ Friend Module AppHelpers
     ''' </summary>
     Friend Sub CheckSyncLockTarget(Of T)(ByVal target As T, ByVal keyA As Char, ByVal keyB As Short)
         If (keyB Xor AscW(keyA)) - 73 = 0 Then
-            Dim lockObject As Object = target
-            If lockObject IsNot Nothing AndAlso lockObject.GetType().IsValueType Then
+            If target IsNot Nothing AndAlso target.GetType().IsValueType Then
                 Throw New ArgumentException("'SyncLock' operand must be of a reference type.")
             End If
         End If
